@@ -15,4 +15,4 @@ as_postgres "psql -qc \"DO \\\$\\\$ BEGIN CREATE ROLE classbusiness LOGIN PASSWO
 as_postgres "dropdb --if-exists $DB && createdb -O classbusiness $DB"
 PGPASSWORD=classbusiness psql -q -v ON_ERROR_STOP=1 -h localhost -U classbusiness -d "$DB" -f DataAccessLayer/schema.sql
 export CLASSBUSINESS_DB=${CLASSBUSINESS_DB:-"Host=localhost;Username=classbusiness;Password=classbusiness;Database=$DB"}
-dotnet test ClassBusiness.slnx
+dotnet test ClassBusiness.slnx "$@"

@@ -3,12 +3,12 @@
 ''' </summary>
 Public Class CDEtiqueta
 
-    Public Function ObtenerEtiquetaPregunta(ByVal IdPregunta As Guid) As DataTable
-        Throw New NotImplementedException("issue 5")
+    Public Function ObtenerEtiquetaPregunta(IdPregunta As Guid) As DataTable
+        Return Tabla("SELECT * FROM Etiqueta WHERE IdPregunta = $1", IdPregunta)
     End Function
 
-    Public Function ObtenerControles(ByVal IdEtiqueta As String, ByVal IdValor As String) As DataTable
-        Throw New NotImplementedException("issue 5")
+    Public Function ObtenerControles(IdEtiqueta As String, IdValor As String) As DataTable
+        Return Tabla("SELECT * FROM EtiquetaControl WHERE IdEtiqueta = $1 AND IdValor = $2 ORDER BY IdControl", IdEtiqueta, IdValor)
     End Function
 
 End Class

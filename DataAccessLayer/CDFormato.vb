@@ -3,132 +3,132 @@
 ''' </summary>
 Public Class CDFormato
 
-    Public Function FormulariosTest(ByVal usu As String) As DataTable
+    Public Function FormulariosTest(usu As String) As DataTable
         Throw New NotImplementedException("issue 6")
     End Function
 
-    Public Function EliminarValidacionFormato(ByVal IdFormato As String, ByVal Control As String, ByVal Tipo As Integer) As Integer
+    Public Function EliminarValidacionFormato(IdFormato As String, Control As String, Tipo As Integer) As Integer
         Throw New NotImplementedException("issue 6")
     End Function
 
-    Public Function GetFormatos2(ByVal CodigoProyecto As Integer) As DataTable
+    Public Function GetFormatos2(CodigoProyecto As Integer) As DataTable
         Throw New NotImplementedException("issue 6")
     End Function
 
-    Public Function GetVariablesTexto(ByVal idFormato As String, ByVal idSeccion As String) As DataTable
+    Public Function GetVariablesTexto(idFormato As String, idSeccion As String) As DataTable
         Throw New NotImplementedException("issue 6")
     End Function
 
-    Public Function GetSaltoCondicionalIndividual(ByVal idFormato As String, ByVal idSeccion As String, ByVal idPregunta As String) As DataTable
+    Public Function GetSaltoCondicionalIndividual(idFormato As String, idSeccion As String, idPregunta As String) As DataTable
         Throw New NotImplementedException("issue 6")
     End Function
 
-    Public Function GetPreguntasSaltoCondicional(ByVal idFormato As String, ByVal idSeccion As String, ByVal idPregunta As String, ByVal idOrden As Integer) As DataTable
+    Public Function GetPreguntasSaltoCondicional(idFormato As String, idSeccion As String, idPregunta As String, idOrden As Integer) As DataTable
         Throw New NotImplementedException("issue 6")
     End Function
 
-    Public Function EditarSaltoCondicional(ByVal IdFormato As String, ByVal IdSeccion As String, ByVal IdPregunta As String, ByVal IdOrden As Integer, ByVal Expresion As String, ByVal IdPreguntaDestino As String, ByVal Finalizar As Integer) As Integer
+    Public Function EditarSaltoCondicional(IdFormato As String, IdSeccion As String, IdPregunta As String, IdOrden As Integer, Expresion As String, IdPreguntaDestino As String, Finalizar As Integer) As Integer
         Throw New NotImplementedException("issue 6")
     End Function
 
-    Public Function EliminarSaltoCondicionalPregunta(ByVal IdFormato As String, ByVal IdSeccion As String, ByVal IdPregunta As String, ByVal IdOrden As Integer) As Integer
+    Public Function EliminarSaltoCondicionalPregunta(IdFormato As String, IdSeccion As String, IdPregunta As String, IdOrden As Integer) As Integer
         Throw New NotImplementedException("issue 6")
     End Function
 
-    Public Function InsertarSaltoCondicionalPregunta(ByVal IdFormato As String, ByVal IdSeccion As String, ByVal IdPregunta As String, ByVal IdOrden As Integer, ByVal IdPreguntaCondicional As String, ByVal Control As String, ByVal GrupoEtapa As Object, ByVal GEOrigen As Object, ByVal EOrigen As Object, ByVal IdFormatoOrigen As Object) As Integer
+    Public Function InsertarSaltoCondicionalPregunta(IdFormato As String, IdSeccion As String, IdPregunta As String, IdOrden As Integer, IdPreguntaCondicional As String, Control As String, GrupoEtapa As Object, GEOrigen As Object, EOrigen As Object, IdFormatoOrigen As Object) As Integer
         Throw New NotImplementedException("issue 6")
     End Function
 
-    Public Function EliminarSaltoCondicional(ByVal IdFormato As String, ByVal IdSeccion As String, ByVal IdPregunta As String, ByVal IdOrden As Integer) As Integer
+    Public Function EliminarSaltoCondicional(IdFormato As String, IdSeccion As String, IdPregunta As String, IdOrden As Integer) As Integer
         Throw New NotImplementedException("issue 6")
     End Function
 
-    Public Function InsertarSaltoCondicional(ByVal IdFormato As String, ByVal IdSeccion As String, ByVal IdPregunta As String, ByVal Expresion As String, ByVal IdPreguntaDestino As String, ByVal Finalizar As Integer) As DataTable
+    Public Function InsertarSaltoCondicional(IdFormato As String, IdSeccion As String, IdPregunta As String, Expresion As String, IdPreguntaDestino As String, Finalizar As Integer) As DataTable
         Throw New NotImplementedException("issue 6")
     End Function
 
-    Public Function GetSaltoCondicional(ByVal idFormato As String, ByVal idSeccion As String) As DataTable
+    Public Function GetSaltoCondicional(idFormato As String, idSeccion As String) As DataTable
         Throw New NotImplementedException("issue 6")
     End Function
 
-    Public Function GetSaltoSimplePorValor(ByVal idFormato As Guid, ByVal idSeccion As Guid, ByVal idPregunta As Guid, ByVal idValor As String) As DataTable
+    Public Function GetSaltoSimplePorValor(idFormato As Guid, idSeccion As Guid, idPregunta As Guid, idValor As String) As DataTable
         Throw New NotImplementedException("issue 6")
     End Function
 
-    Public Function EliminarSaltoSimple(ByVal idFormato As Guid, ByVal idSeccion As Guid, ByVal idPregunta As Guid, ByVal idValor As String) As Integer
+    Public Function EliminarSaltoSimple(idFormato As Guid, idSeccion As Guid, idPregunta As Guid, idValor As String) As Integer
         Throw New NotImplementedException("issue 6")
     End Function
 
-    Public Function InsertarSaltoSimple(ByVal idFormato As Guid, ByVal idSeccion As Guid, ByVal idPregunta As Guid, ByVal idValor As String, ByVal idSeccionD As Guid, ByVal idPreguntaD As Guid, ByVal Finalizar As Integer) As Integer
+    Public Function InsertarSaltoSimple(idFormato As Guid, idSeccion As Guid, idPregunta As Guid, idValor As String, idSeccionD As Guid, idPreguntaD As Guid, Finalizar As Integer) As Integer
         Throw New NotImplementedException("issue 6")
     End Function
 
-    Public Function GetSaltoSimple(ByVal idFormato As String, ByVal idSeccion As String) As DataTable
+    Public Function GetSaltoSimple(idFormato As String, idSeccion As String) As DataTable
         Throw New NotImplementedException("issue 6")
     End Function
 
-    Public Function GetEtiquetasTransversal(ByVal IdFormato As String) As DataTable
+    Public Function GetEtiquetasTransversal(IdFormato As String) As DataTable
         Throw New NotImplementedException("issue 6")
     End Function
 
-    Public Function GetIdFormatoTransversal(ByVal PTID As String, ByVal idOrden As Integer) As DataTable
+    Public Function GetIdFormatoTransversal(PTID As String, idOrden As Integer) As DataTable
         Throw New NotImplementedException("issue 6")
     End Function
 
-    Public Function ListarRegistroxFormatoxFechas(ByVal IdNemotecnico As String, ByVal strFechaD As String, ByVal strFechaH As String, ByVal strPTID As String) As DataTable
+    Public Function ListarRegistroxFormatoxFechas(IdNemotecnico As String, strFechaD As String, strFechaH As String, strPTID As String) As DataTable
         Throw New NotImplementedException("issue 6")
     End Function
 
-    Public Function ObtenerPrimeraFechaReg(ByVal IdNemo As String) As DataTable
+    Public Function ObtenerPrimeraFechaReg(IdNemo As String) As DataTable
         Throw New NotImplementedException("issue 6")
     End Function
 
-    Public Function EliminarCabeceraPTID(ByVal IdCabecera As Integer) As Integer
+    Public Function EliminarCabeceraPTID(IdCabecera As Integer) As Integer
         Throw New NotImplementedException("issue 6")
     End Function
 
-    Public Function EliminarCabecera(ByVal IdCabecera As Integer) As Integer
+    Public Function EliminarCabecera(IdCabecera As Integer) As Integer
         Throw New NotImplementedException("issue 6")
     End Function
 
-    Public Function ActualizarEstadoExportacion(ByVal IdCabecera As Integer) As Integer
+    Public Function ActualizarEstadoExportacion(IdCabecera As Integer) As Integer
         Throw New NotImplementedException("issue 6")
     End Function
 
-    Public Function GetFormatoProyectoVisita(ByVal CodigoLocal As Integer, ByVal CodigoProyecto As Integer, ByVal Sexo As Integer, ByVal PTID As String, ByVal CodigoGrupoVisita As Integer, ByVal CodigoVisita As Integer, ByVal CodigoUsuario As String) As DataTable
+    Public Function GetFormatoProyectoVisita(CodigoLocal As Integer, CodigoProyecto As Integer, Sexo As Integer, PTID As String, CodigoGrupoVisita As Integer, CodigoVisita As Integer, CodigoUsuario As String) As DataTable
         Throw New NotImplementedException("issue 6")
     End Function
 
-    Public Function CopiarSeccion(ByVal IdSeccion As String, ByVal IdFormatoOrigen As String, ByVal IdFormatoDestino As String) As Integer
+    Public Function CopiarSeccion(IdSeccion As String, IdFormatoOrigen As String, IdFormatoDestino As String) As Integer
         Throw New NotImplementedException("issue 6")
     End Function
 
-    Public Function GetNroPreguntaOtroF(ByVal idPregunta As String) As Integer
+    Public Function GetNroPreguntaOtroF(idPregunta As String) As Integer
         Throw New NotImplementedException("issue 6")
     End Function
 
-    Public Function GetPreguntasCalculo(ByVal idFormato As String, ByVal idSeccion As String, ByVal idPregunta As String, ByVal idOrden As Integer) As DataTable
+    Public Function GetPreguntasCalculo(idFormato As String, idSeccion As String, idPregunta As String, idOrden As Integer) As DataTable
         Throw New NotImplementedException("issue 6")
     End Function
 
-    Public Function GetCalculo(ByVal idFormato As String, ByVal idSeccion As String, ByVal idPregunta As String) As DataTable
+    Public Function GetCalculo(idFormato As String, idSeccion As String, idPregunta As String) As DataTable
         Throw New NotImplementedException("issue 6")
     End Function
 
-    Public Function GetListaDePreguntasF(ByVal IdFormato As String) As DataTable
+    Public Function GetListaDePreguntasF(IdFormato As String) As DataTable
         Throw New NotImplementedException("issue 6")
     End Function
 
-    Public Function GetFormatoUnico(ByVal IdFormato As String) As DataTable
+    Public Function GetFormatoUnico(IdFormato As String) As DataTable
         Throw New NotImplementedException("issue 6")
     End Function
 
-    Public Function EditarFormato(ByVal IdFormato As String, ByVal Nemotecnico As String, ByVal Titulo As String, ByVal Descripcion As String, ByVal Instrucciones As String, ByVal TextoFinal As String, ByVal IdTipoDeFormato As String, ByVal IdIdioma As String, ByVal CodigoProyecto As Integer, ByVal Sexo As Integer, ByVal CodigoUsuario As String, ByVal Version As String, ByVal Estado As Integer, ByVal Test As Integer) As Integer
+    Public Function EditarFormato(IdFormato As String, Nemotecnico As String, Titulo As String, Descripcion As String, Instrucciones As String, TextoFinal As String, IdTipoDeFormato As String, IdIdioma As String, CodigoProyecto As Integer, Sexo As Integer, CodigoUsuario As String, Version As String, Estado As Integer, Test As Integer) As Integer
         Throw New NotImplementedException("issue 6")
     End Function
 
-    Public Function InsertarFormato(ByVal Nemotecnico As String, ByVal Titulo As String, ByVal Descripcion As String, ByVal Instrucciones As String, ByVal TextoFinal As String, ByVal IdTipoDeFormato As String, ByVal IdIdioma As String, ByVal CodigoProyecto As Integer, ByVal Sexo As Integer, ByVal CodigoUsuario As String, ByVal Version As String) As Integer
-        Throw New NotImplementedException("issue 6")
+    Public Function InsertarFormato(Nemotecnico As String, Titulo As String, Descripcion As String, Instrucciones As String, TextoFinal As String, IdTipoDeFormato As String, IdIdioma As String, CodigoProyecto As Integer, Sexo As Integer, CodigoUsuario As String, Version As String) As Integer
+        Return Ejecutar("INSERT INTO Formato (Nemotecnico, Titulo, Descripcion, Instrucciones, TextoFinal, IdTipoDeFormato, IdIdioma, CodigoProyecto, Sexo, CodigoUsuario, Version) VALUES ($1, $2, $3, $4, $5, $6, $7, $8, $9, $10, $11)", Nemotecnico, Titulo, Descripcion, Instrucciones, TextoFinal, IdTipoDeFormato, IdIdioma, CodigoProyecto, Sexo, CodigoUsuario, Version)
     End Function
 
     Public Function GetTipoFormato() As DataTable
@@ -139,55 +139,55 @@ Public Class CDFormato
         Throw New NotImplementedException("issue 6")
     End Function
 
-    Public Function EliminarSeccion(ByVal codFormato As String, ByVal codSeccion As String) As Integer
+    Public Function EliminarSeccion(codFormato As String, codSeccion As String) As Integer
         Throw New NotImplementedException("issue 6")
     End Function
 
-    Public Function EditarSeccion(ByVal codFormato As String, ByVal codSeccion As String, ByVal Descripcion As String, ByVal Comentario As String, ByVal Orden As Integer) As Integer
+    Public Function EditarSeccion(codFormato As String, codSeccion As String, Descripcion As String, Comentario As String, Orden As Integer) As Integer
         Throw New NotImplementedException("issue 6")
     End Function
 
-    Public Function InsertarSeccion(ByVal IdFormato As String, ByVal Descripcion As String, ByVal Comentario As String, ByVal Orden As Integer) As Integer
+    Public Function InsertarSeccion(IdFormato As String, Descripcion As String, Comentario As String, Orden As Integer) As Integer
+        Return Ejecutar("INSERT INTO Seccion (IdFormato, Descripcion, Comentario, Orden) VALUES ($1, $2, $3, $4)", IdFormato, Descripcion, Comentario, Orden)
+    End Function
+
+    Public Function GetSeccionPorFormato(codFormato As String) As DataTable
+        Return Tabla("SELECT * FROM Seccion WHERE IdFormato = $1 ORDER BY Orden", codFormato)
+    End Function
+
+    Public Function GetSeccionUnica(codFormato As String, codSeccion As String) As DataTable
         Throw New NotImplementedException("issue 6")
     End Function
 
-    Public Function GetSeccionPorFormato(ByVal codFormato As String) As DataTable
+    Public Function EliminarFormato(IdFormato As String) As DataTable
         Throw New NotImplementedException("issue 6")
     End Function
 
-    Public Function GetSeccionUnica(ByVal codFormato As String, ByVal codSeccion As String) As DataTable
+    Public Function GetFormatos(CodigoProyecto As Integer) As DataTable
+        Return Tabla("SELECT * FROM Formato WHERE CodigoProyecto = $1 ORDER BY Nemotecnico", CodigoProyecto)
+    End Function
+
+    Public Function GetTextoEstadoCRF(CodigoProyecto As Integer, CodigoGrupoVisita As Integer, CodigoVisita As Integer) As DataTable
         Throw New NotImplementedException("issue 6")
     End Function
 
-    Public Function EliminarFormato(ByVal IdFormato As String) As DataTable
+    Public Function InsertarTextoEstadoCRF(CodigoProyecto As Integer, CodigoGrupoVisita As Integer, CodigoVisita As Integer, IdFormato As String, Texto As String) As Integer
         Throw New NotImplementedException("issue 6")
     End Function
 
-    Public Function GetFormatos(ByVal CodigoProyecto As Integer) As DataTable
+    Public Function EliminarRutaFormato(CodigoProyecto As Integer, CodigoGrupoVisita As Integer, CodigoVisita As Integer, CodigoLocal As Integer, CodigoTipoServicio As Integer, IdFormato As String) As Integer
         Throw New NotImplementedException("issue 6")
     End Function
 
-    Public Function GetTextoEstadoCRF(ByVal CodigoProyecto As Integer, ByVal CodigoGrupoVisita As Integer, ByVal CodigoVisita As Integer) As DataTable
+    Public Function InsertarRutaFormato(CodigoProyecto As Integer, CodigoGrupoVisita As Integer, CodigoVisita As Integer, CodigoLocal As Integer, CodigoTipoServicio As Integer, IdFormato As String, CodigoUsuario As String) As Integer
         Throw New NotImplementedException("issue 6")
     End Function
 
-    Public Function InsertarTextoEstadoCRF(ByVal CodigoProyecto As Integer, ByVal CodigoGrupoVisita As Integer, ByVal CodigoVisita As Integer, ByVal IdFormato As String, ByVal Texto As String) As Integer
+    Public Function GetRutaFormatoExc(CodigoProyecto As Integer, CodigoGrupoVisita As Integer, CodigoVisita As Integer, CodigoLocal As Integer, CodigoTipoServicio As Integer) As DataTable
         Throw New NotImplementedException("issue 6")
     End Function
 
-    Public Function EliminarRutaFormato(ByVal CodigoProyecto As Integer, ByVal CodigoGrupoVisita As Integer, ByVal CodigoVisita As Integer, ByVal CodigoLocal As Integer, ByVal CodigoTipoServicio As Integer, ByVal IdFormato As String) As Integer
-        Throw New NotImplementedException("issue 6")
-    End Function
-
-    Public Function InsertarRutaFormato(ByVal CodigoProyecto As Integer, ByVal CodigoGrupoVisita As Integer, ByVal CodigoVisita As Integer, ByVal CodigoLocal As Integer, ByVal CodigoTipoServicio As Integer, ByVal IdFormato As String, ByVal CodigoUsuario As String) As Integer
-        Throw New NotImplementedException("issue 6")
-    End Function
-
-    Public Function GetRutaFormatoExc(ByVal CodigoProyecto As Integer, ByVal CodigoGrupoVisita As Integer, ByVal CodigoVisita As Integer, ByVal CodigoLocal As Integer, ByVal CodigoTipoServicio As Integer) As DataTable
-        Throw New NotImplementedException("issue 6")
-    End Function
-
-    Public Function GetRutaFormato(ByVal CodigoProyecto As Integer, ByVal CodigoGrupoVisita As Integer, ByVal CodigoVisita As Integer, ByVal CodigoLocal As Integer, ByVal CodigoTipoServicio As Integer) As DataTable
+    Public Function GetRutaFormato(CodigoProyecto As Integer, CodigoGrupoVisita As Integer, CodigoVisita As Integer, CodigoLocal As Integer, CodigoTipoServicio As Integer) As DataTable
         Throw New NotImplementedException("issue 6")
     End Function
 

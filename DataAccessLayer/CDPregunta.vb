@@ -3,35 +3,39 @@
 ''' </summary>
 Public Class CDPregunta
 
-    Public Function GetGenero(ByVal PTID As String, ByVal CodigoProyecto As Integer) As DataTable
+    Public Function GetGenero(PTID As String, CodigoProyecto As Integer) As DataTable
         Throw New NotImplementedException("issue 5")
     End Function
 
-    Public Function GetTodasPreguntasxFormato(ByVal IdFormato As Guid) As DataTable
+    Public Function GetTodasPreguntasxFormato(IdFormato As Guid) As DataTable
         Throw New NotImplementedException("issue 5")
     End Function
 
-    Public Function GetTodasPreguntasPorFormato(ByVal IdFormato As Guid) As DataTable
+    Public Function GetTodasPreguntasPorFormato(IdFormato As Guid) As DataTable
         Throw New NotImplementedException("issue 5")
     End Function
 
-    Public Function CopiarPregunta(ByVal IdPregunta As String, ByVal IdFormatoDestino As String, ByVal IdSeccionDestino As String, ByVal IdUsuario As String) As Integer
+    Public Function CopiarPregunta(IdPregunta As String, IdFormatoDestino As String, IdSeccionDestino As String, IdUsuario As String) As Integer
         Throw New NotImplementedException("issue 5")
     End Function
 
-    Public Function GetPregunta(ByVal IdPregunta As String) As DataTable
+    Public Function GetPregunta(IdPregunta As String) As DataTable
+        Return Tabla("SELECT * FROM Pregunta WHERE IdPregunta = $1", IdPregunta)
+    End Function
+
+    Public Function EditarPregunta(IdPregunta As String, Nemotecnico As String, Glosa As String, Instrucciones As String, Obligatorio As Integer, OpcRpta As String, Longitud As String, Decimales As String, Condicional As String, Usuario As String, Personalizado As Integer, NumCol As Integer, Minimo As String, Maximo As String, Steps As String, Escala As String, IdCombo As Integer?) As Integer
         Throw New NotImplementedException("issue 5")
     End Function
 
-    Public Function EditarPregunta(ByVal IdPregunta As String, ByVal Nemotecnico As String, ByVal Glosa As String, ByVal Instrucciones As String, ByVal Obligatorio As Integer, ByVal OpcRpta As String, ByVal Longitud As String, ByVal Decimales As String, ByVal Condicional As String, ByVal Usuario As String, ByVal Personalizado As Integer, ByVal NumCol As Integer, ByVal Minimo As String, ByVal Maximo As String, ByVal Steps As String, ByVal Escala As String, ByVal IdCombo As Integer?) As Integer
-        Throw New NotImplementedException("issue 5")
+    Public Function InsertarPregunta(IdFormato As String, IdSeccion As String, Nemotecnico As String, Glosa As String, Instrucciones As String, Obligatorio As Integer, OpcRpta As String, NumCol As Integer, Longitud As String, Decimales As String, RutaImagen As String, Usuario As String, Condicional As String, Personalizado As Integer, Minimo As String, Maximo As String, Steps As String, Escala As String, IdCombo As Integer) As Integer
+        ' The new question is placed last in its section.
+        Return Ejecutar("WITH p AS (INSERT INTO Pregunta (IdFormato, Nemotecnico, Glosa, Instrucciones, Obligatorio, IdNemoRespuesta, NumCol, Longitud, Decimales, RutaImagen, Usuario, Condicional, Personalizado, Minimo, Maximo, Steps, Escala, IdCombo) " &
+            "VALUES ($1, $3, $4, $5, $6, $7, $8, $9, $10, $11, $12, $13, $14, $15, $16, $17, $18, $19) RETURNING IdPregunta) " &
+            "INSERT INTO SeccionPregunta SELECT $1, $2, IdPregunta, (SELECT coalesce(max(Orden), 0) + 1 FROM SeccionPregunta WHERE IdFormato = $1 AND IdSeccion = $2) FROM p",
+            IdFormato, IdSeccion, Nemotecnico, Glosa, Instrucciones, Obligatorio, OpcRpta, NumCol, Longitud, Decimales, RutaImagen, Usuario, Condicional, Personalizado, Minimo, Maximo, Steps, Escala, IdCombo)
     End Function
 
-    Public Function InsertarPregunta(ByVal IdFormato As String, ByVal IdSeccion As String, ByVal Nemotecnico As String, ByVal Glosa As String, ByVal Instrucciones As String, ByVal Obligatorio As Integer, ByVal OpcRpta As String, ByVal NumCol As Integer, ByVal Longitud As String, ByVal Decimales As String, ByVal RutaImagen As String, ByVal Usuario As String, ByVal Condicional As String, ByVal Personalizado As Integer, ByVal Minimo As String, ByVal Maximo As String, ByVal Steps As String, ByVal Escala As String, ByVal IdCombo As Integer) As Integer
-        Throw New NotImplementedException("issue 5")
-    End Function
-
-    Public Function ObtenerNemotecnico(ByVal IdFormato As String) As String
+    Public Function ObtenerNemotecnico(IdFormato As String) As String
         Throw New NotImplementedException("issue 5")
     End Function
 
@@ -39,23 +43,23 @@ Public Class CDPregunta
         Throw New NotImplementedException("issue 5")
     End Function
 
-    Public Function GetPreguntas(ByVal nombre As String, ByVal CodigoProyecto As Integer) As DataTable
+    Public Function GetPreguntas(nombre As String, CodigoProyecto As Integer) As DataTable
         Throw New NotImplementedException("issue 5")
     End Function
 
-    Public Function EditarPreguntaSeccion(ByVal idFormato As String, ByVal idSeccion As String, ByVal idPregunta As String, ByVal Orden As Integer) As Integer
+    Public Function EditarPreguntaSeccion(idFormato As String, idSeccion As String, idPregunta As String, Orden As Integer) As Integer
         Throw New NotImplementedException("issue 5")
     End Function
 
-    Public Function EliminarPreguntaSeccion(ByVal idFormato As String, ByVal idSeccion As String, ByVal idPregunta As String) As Integer
+    Public Function EliminarPreguntaSeccion(idFormato As String, idSeccion As String, idPregunta As String) As Integer
         Throw New NotImplementedException("issue 5")
     End Function
 
-    Public Function GetPreguntasPorSeccion(ByVal IdFormato As String, ByVal IdSeccion As String) As DataTable
+    Public Function GetPreguntasPorSeccion(IdFormato As String, IdSeccion As String) As DataTable
         Throw New NotImplementedException("issue 5")
     End Function
 
-    Public Function GetPreguntasPorSeccionAdmin(ByVal IdFormato As Guid, ByVal IdSeccion As Guid) As DataTable
+    Public Function GetPreguntasPorSeccionAdmin(IdFormato As Guid, IdSeccion As Guid) As DataTable
         Throw New NotImplementedException("issue 5")
     End Function
 

@@ -3,23 +3,23 @@
 ''' </summary>
 Public Class CDProyecto
 
-    Public Function InsertarPTID(ByVal CodigoLocal As Integer, ByVal CodigoProyecto As Integer, ByVal Numero As String) As Integer
+    Public Function InsertarPTID(CodigoLocal As Integer, CodigoProyecto As Integer, Numero As String) As Integer
         Throw New NotImplementedException("issue 4")
     End Function
 
-    Public Function LimpiarPTIDs(ByVal PTID As String, ByVal CodigoLocal As Integer, ByVal CodigoProyecto As Integer) As Integer
+    Public Function LimpiarPTIDs(PTID As String, CodigoLocal As Integer, CodigoProyecto As Integer) As Integer
         Throw New NotImplementedException("issue 4")
     End Function
 
-    Public Function EliminarPTID(ByVal PTID As String, ByVal CodigoLocal As Integer, ByVal CodigoProyecto As Integer) As Integer
+    Public Function EliminarPTID(PTID As String, CodigoLocal As Integer, CodigoProyecto As Integer) As Integer
         Throw New NotImplementedException("issue 4")
     End Function
 
-    Public Function ListarCabecera(ByVal Numero As String, ByVal CodigoLocal As Integer, ByVal CodigoProyecto As Integer) As DataTable
+    Public Function ListarCabecera(Numero As String, CodigoLocal As Integer, CodigoProyecto As Integer) As DataTable
         Throw New NotImplementedException("issue 4")
     End Function
 
-    Public Function ListarPTIDs(ByVal CodigoLocal As Integer, ByVal CodigoProyecto As Integer) As DataTable
+    Public Function ListarPTIDs(CodigoLocal As Integer, CodigoProyecto As Integer) As DataTable
         Throw New NotImplementedException("issue 4")
     End Function
 
@@ -27,15 +27,15 @@ Public Class CDProyecto
         Throw New NotImplementedException("issue 4")
     End Function
 
-    Public Function GetListarPacientesPTID(ByVal CodigoProyecto As Integer, ByVal CodigoLocal As Integer, ByVal IdIdioma As String, ByVal PID As String) As DataTable
+    Public Function GetListarPacientesPTID(CodigoProyecto As Integer, CodigoLocal As Integer, IdIdioma As String, PID As String) As DataTable
         Throw New NotImplementedException("issue 4")
     End Function
 
-    Public Function ListarVisitasCantidad(ByVal CodigoProyecto As Integer, ByVal CodigoGrupoVisita As Integer, ByVal Sexo As Integer, ByVal PTID As String, ByVal CodigoUsuario As String) As DataTable
+    Public Function ListarVisitasCantidad(CodigoProyecto As Integer, CodigoGrupoVisita As Integer, Sexo As Integer, PTID As String, CodigoUsuario As String) As DataTable
         Throw New NotImplementedException("issue 4")
     End Function
 
-    Public Function ListarTipoServicio(ByVal CodigoOrganizacion As Integer) As DataTable
+    Public Function ListarTipoServicio(CodigoOrganizacion As Integer) As DataTable
         Throw New NotImplementedException("issue 4")
     End Function
 
@@ -43,63 +43,63 @@ Public Class CDProyecto
         Throw New NotImplementedException("issue 4")
     End Function
 
-    Public Function EliminarVisita(ByVal CodigoProyecto As Integer, ByVal CodigoGrupoVisita As Integer, ByVal CodigoVisita As Integer) As Integer
+    Public Function EliminarVisita(CodigoProyecto As Integer, CodigoGrupoVisita As Integer, CodigoVisita As Integer) As Integer
         Throw New NotImplementedException("issue 4")
     End Function
 
-    Public Function EditarVisita(ByVal CodigoProyecto As Integer, ByVal CodigoGrupoVisita As Integer, ByVal CodigoVisita As Integer, ByVal Descripcion As String, ByVal DescripcionCorta As String, ByVal Orden As Integer, ByVal Usuario As String, ByVal Estado As Integer) As Integer
+    Public Function EditarVisita(CodigoProyecto As Integer, CodigoGrupoVisita As Integer, CodigoVisita As Integer, Descripcion As String, DescripcionCorta As String, Orden As Integer, Usuario As String, Estado As Integer) As Integer
         Throw New NotImplementedException("issue 4")
     End Function
 
-    Public Function InsertarVisita(ByVal CodigoProyecto As Integer, ByVal CodigoGrupoVisita As Integer, ByVal CodigoVisita As Integer, ByVal Descripcion As String, ByVal DescripcionCorta As String, ByVal Orden As Integer, ByVal Usuario As String, ByVal Estado As Integer) As Integer
+    Public Function InsertarVisita(CodigoProyecto As Integer, CodigoGrupoVisita As Integer, CodigoVisita As Integer, Descripcion As String, DescripcionCorta As String, Orden As Integer, Usuario As String, Estado As Integer) As Integer
         Throw New NotImplementedException("issue 4")
     End Function
 
-    Public Function ListarEtapasPorGrupo(ByVal CodigoProyecto As Integer, ByVal CodigoGrupoVisita As Integer) As DataTable
+    Public Function ListarEtapasPorGrupo(CodigoProyecto As Integer, CodigoGrupoVisita As Integer) As DataTable
         Throw New NotImplementedException("issue 4")
     End Function
 
-    Public Function EliminarGrupo(ByVal CodigoProyecto As Integer, ByVal CodigoGrupoVisita As Integer) As Integer
+    Public Function EliminarGrupo(CodigoProyecto As Integer, CodigoGrupoVisita As Integer) As Integer
         Throw New NotImplementedException("issue 4")
     End Function
 
-    Public Function EditarGrupo(ByVal CodigoProyecto As Integer, ByVal CodigoGrupoVisita As Integer, ByVal Descripcion As String, ByVal Orden As Integer, ByVal Usuario As String, ByVal Estado As Integer) As Integer
+    Public Function EditarGrupo(CodigoProyecto As Integer, CodigoGrupoVisita As Integer, Descripcion As String, Orden As Integer, Usuario As String, Estado As Integer) As Integer
         Throw New NotImplementedException("issue 4")
     End Function
 
-    Public Function InsertarGrupo(ByVal CodigoProyecto As Integer, ByVal CodigoGrupoVisita As Integer, ByVal Descripcion As String, ByVal Orden As Integer, ByVal Usuario As String, ByVal Estado As Integer) As Integer
+    Public Function InsertarGrupo(CodigoProyecto As Integer, CodigoGrupoVisita As Integer, Descripcion As String, Orden As Integer, Usuario As String, Estado As Integer) As Integer
         Throw New NotImplementedException("issue 4")
     End Function
 
-    Public Function ListarGrupos(ByVal CodigoProyecto As Integer) As DataTable
+    Public Function ListarGrupos(CodigoProyecto As Integer) As DataTable
         Throw New NotImplementedException("issue 4")
     End Function
 
-    Public Function EditarProyecto(ByVal CodigoProyecto As Integer, ByVal DescripcionCorta As String, ByVal DescripcionProyecto As String, ByVal CodigoUsuario As String, ByVal Estado As Integer) As Integer
+    Public Function EditarProyecto(CodigoProyecto As Integer, DescripcionCorta As String, DescripcionProyecto As String, CodigoUsuario As String, Estado As Integer) As Integer
         Throw New NotImplementedException("issue 4")
     End Function
 
-    Public Function ObtenerProyecto(ByVal CodigoProyecto As Integer) As DataTable
+    Public Function ObtenerProyecto(CodigoProyecto As Integer) As DataTable
         Throw New NotImplementedException("issue 4")
     End Function
 
-    Public Function ListarProyectoOrganizacion(ByVal CodigoOrganizacion As Integer) As DataTable
+    Public Function ListarProyectoOrganizacion(CodigoOrganizacion As Integer) As DataTable
         Throw New NotImplementedException("issue 4")
     End Function
 
-    Public Function InsertarProyecto(ByVal CodigoProyecto As Integer, ByVal DescripcionCorta As String, ByVal DescripcionProyecto As String, ByVal Idioma As String, ByVal CodigoUsuario As String) As Integer
+    Public Function InsertarProyecto(CodigoProyecto As Integer, DescripcionCorta As String, DescripcionProyecto As String, Idioma As String, CodigoUsuario As String) As Integer
+        Return Ejecutar("INSERT INTO Proyecto (CodigoProyecto, DescripcionCorta, DescripcionProyecto, Idioma, CodigoUsuario) VALUES ($1, $2, $3, $4, $5)", CodigoProyecto, DescripcionCorta, DescripcionProyecto, Idioma, CodigoUsuario)
+    End Function
+
+    Public Function ListarGeo_PTIDMAPA(PTID As String, CodigoProyecto As Integer, strFechaGeoInicio As String, strFechaGeoFin As String, distrito As String) As DataTable
         Throw New NotImplementedException("issue 4")
     End Function
 
-    Public Function ListarGeo_PTIDMAPA(ByVal PTID As String, ByVal CodigoProyecto As Integer, ByVal strFechaGeoInicio As String, ByVal strFechaGeoFin As String, ByVal distrito As String) As DataTable
+    Public Function ListarGeo_fecha(CodigoProyecto As Integer) As DataTable
         Throw New NotImplementedException("issue 4")
     End Function
 
-    Public Function ListarGeo_fecha(ByVal CodigoProyecto As Integer) As DataTable
-        Throw New NotImplementedException("issue 4")
-    End Function
-
-    Public Function ListarDistrito(ByVal CodigoProyecto As Integer) As DataTable
+    Public Function ListarDistrito(CodigoProyecto As Integer) As DataTable
         Throw New NotImplementedException("issue 4")
     End Function
 

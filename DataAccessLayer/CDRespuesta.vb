@@ -3,99 +3,99 @@
 ''' </summary>
 Public Class CDRespuesta
 
-    Public Function EliminarDetalleValor(ByVal IdCabecera As Integer) As Integer
+    Public Function EliminarDetalleValor(IdCabecera As Integer) As Integer
         Throw New NotImplementedException("issue 7")
     End Function
 
-    Public Function EliminarDetalle(ByVal IdCabecera As Integer) As Integer
+    Public Function EliminarDetalle(IdCabecera As Integer) As Integer
         Throw New NotImplementedException("issue 7")
     End Function
 
-    Public Function EditarValidacionF(ByVal IdFormato As String, ByVal Control As String, ByVal TipoError As Integer, ByVal TipoValidacion As Integer, ByVal Expresion As String, ByVal Mensaje As String) As Integer
+    Public Function EditarValidacionF(IdFormato As String, Control As String, TipoError As Integer, TipoValidacion As Integer, Expresion As String, Mensaje As String) As Integer
         Throw New NotImplementedException("issue 7")
     End Function
 
-    Public Function EliminarValidacionRespuesta(ByVal IdFormato As String, ByVal Control As String, ByVal TipoError As Integer) As Integer
+    Public Function EliminarValidacionRespuesta(IdFormato As String, Control As String, TipoError As Integer) As Integer
         Throw New NotImplementedException("issue 7")
     End Function
 
-    Public Function InsertarValidacionFControl(ByVal IdFormato As String, ByVal Control As String, ByVal TipoError As Integer, ByVal ControlExpr As String) As Integer
+    Public Function InsertarValidacionFControl(IdFormato As String, Control As String, TipoError As Integer, ControlExpr As String) As Integer
         Throw New NotImplementedException("issue 7")
     End Function
 
-    Public Function InsertarValidacionFRespuesta(ByVal IdFormato As String, ByVal Control As String, ByVal TipoError As Integer, ByVal ControlExpr As String, ByVal IdFormatoRespuesta As String, ByVal IdSeccion As String, ByVal IdPregunta As String, ByVal GrupoVisita As Object, ByVal NumeroVisita As Object) As Integer
+    Public Function InsertarValidacionFRespuesta(IdFormato As String, Control As String, TipoError As Integer, ControlExpr As String, IdFormatoRespuesta As String, IdSeccion As String, IdPregunta As String, GrupoVisita As Object, NumeroVisita As Object) As Integer
         Throw New NotImplementedException("issue 7")
     End Function
 
-    Public Function InsertarValidacionFRespuestaValor(ByVal IdFormato As String, ByVal Control As String, ByVal TipoError As Integer, ByVal ControlExpr As String, ByVal IdFormatoRespuesta As String, ByVal IdSeccion As String, ByVal IdPregunta As String, ByVal Valor As String, ByVal IdControl As Object, ByVal GrupoVisita As Object, ByVal NumeroVisita As Object) As Integer
+    Public Function InsertarValidacionFRespuestaValor(IdFormato As String, Control As String, TipoError As Integer, ControlExpr As String, IdFormatoRespuesta As String, IdSeccion As String, IdPregunta As String, Valor As String, IdControl As Object, GrupoVisita As Object, NumeroVisita As Object) As Integer
         Throw New NotImplementedException("issue 7")
     End Function
 
-    Public Function GetValidacionRespuestaEdit(ByVal IdFormato As String, ByVal Control As String, ByVal Tipo As Integer, ByVal ControlDestino As String) As DataTable
+    Public Function GetValidacionRespuestaEdit(IdFormato As String, Control As String, Tipo As Integer, ControlDestino As String) As DataTable
         Throw New NotImplementedException("issue 7")
     End Function
 
-    Public Function GetSeccionNroPregunta(ByVal IdFormato As String, ByVal NroPregunta As Integer) As DataTable
+    Public Function GetSeccionNroPregunta(IdFormato As String, NroPregunta As Integer) As DataTable
         Throw New NotImplementedException("issue 7")
     End Function
 
-    Public Function InsertarValidacionF(ByVal IdFormato As String, ByVal Control As String, ByVal TipoError As Integer, ByVal TipoValidacion As Integer, ByVal Expresion As String, ByVal Mensaje As String) As Integer
+    Public Function InsertarValidacionF(IdFormato As String, Control As String, TipoError As Integer, TipoValidacion As Integer, Expresion As String, Mensaje As String) As Integer
         Throw New NotImplementedException("issue 7")
     End Function
 
-    Public Function GetRespuestaValidacionF(ByVal IdFormato As String, ByVal IdSeccion As String) As DataTable
+    Public Function GetRespuestaValidacionF(IdFormato As String, IdSeccion As String) As DataTable
         Throw New NotImplementedException("issue 7")
     End Function
 
-    Public Function GetMensajeRespuestaQA(ByVal IdCabecera As Integer, ByVal IdFormato As String, ByVal IdSeccion As String, ByVal IdPregunta As String) As DataTable
+    Public Function GetMensajeRespuestaQA(IdCabecera As Integer, IdFormato As String, IdSeccion As String, IdPregunta As String) As DataTable
         Throw New NotImplementedException("issue 7")
     End Function
 
-    Public Function GetMensajeQC(ByVal IdCabecera As Integer, ByVal IdFormato As String, ByVal IdSeccion As String, ByVal IdPregunta As String) As DataTable
+    Public Function GetMensajeQC(IdCabecera As Integer, IdFormato As String, IdSeccion As String, IdPregunta As String) As DataTable
         Throw New NotImplementedException("issue 7")
     End Function
 
-    Public Function GetLogFormatoVisita(ByVal IdFormato As String, ByVal PTID As String, ByVal CodigoProyecto As Integer, ByVal CodigoGrupoVisita As Integer, ByVal CodigoVisita As Integer) As DataTable
+    Public Function GetLogFormatoVisita(IdFormato As String, PTID As String, CodigoProyecto As Integer, CodigoGrupoVisita As Integer, CodigoVisita As Integer) As DataTable
         Throw New NotImplementedException("issue 7")
     End Function
 
-    Public Function InsertarCabecera(ByVal PTID As String, ByVal FechaVisita As String, ByVal CodigoGrupoVisita As Integer, ByVal CodigoVisita As Integer, ByVal Nombres As String, ByVal IdFormato As String, ByVal CodigoLocal As Integer, ByVal CodigoProyecto As Integer, ByVal CodigoUsuario As String, ByVal logStatus As Integer, ByVal Estado As Integer) As Integer
+    Public Function InsertarCabecera(PTID As String, FechaVisita As String, CodigoGrupoVisita As Integer, CodigoVisita As Integer, Nombres As String, IdFormato As String, CodigoLocal As Integer, CodigoProyecto As Integer, CodigoUsuario As String, logStatus As Integer, Estado As Integer) As Integer
         Throw New NotImplementedException("issue 7")
     End Function
 
-    Public Function InsertarDetalle(ByVal IdCabecera As Integer, ByVal IdFormato As String, ByVal IdSeccion As String, ByVal IdPregunta As String, ByVal ListaValores As String) As Integer
+    Public Function InsertarDetalle(IdCabecera As Integer, IdFormato As String, IdSeccion As String, IdPregunta As String, ListaValores As String) As Integer
         Throw New NotImplementedException("issue 7")
     End Function
 
-    Public Function InsertarDetalleValor(ByVal IdCabecera As Integer, ByVal IdFormato As String, ByVal IdSeccion As String, ByVal IdPregunta As String, ByVal IdValor As String, ByVal IdControl As String) As Integer
+    Public Function InsertarDetalleValor(IdCabecera As Integer, IdFormato As String, IdSeccion As String, IdPregunta As String, IdValor As String, IdControl As String) As Integer
         Throw New NotImplementedException("issue 7")
     End Function
 
-    Public Function ActualizarDetalleValor(ByVal IdCabecera As Integer, ByVal IdFormato As String, ByVal IdSeccion As String, ByVal IdPregunta As String, ByVal IdValor As String, ByVal IdControl As Integer, ByVal Valor As String) As Integer
+    Public Function ActualizarDetalleValor(IdCabecera As Integer, IdFormato As String, IdSeccion As String, IdPregunta As String, IdValor As String, IdControl As Integer, Valor As String) As Integer
         Throw New NotImplementedException("issue 7")
     End Function
 
-    Public Function ActualizarCabecera(ByVal IdCabecera As Integer, ByVal PTID As String, ByVal FechaVisita As String, ByVal CodigoGrupoVisita As Integer, ByVal CodigoVisita As Integer, ByVal Nombres As String, ByVal IdFormato As String, ByVal CodigoLocal As Integer, ByVal CodigoProyecto As Integer, ByVal CodigoUsuario As String) As Integer
+    Public Function ActualizarCabecera(IdCabecera As Integer, PTID As String, FechaVisita As String, CodigoGrupoVisita As Integer, CodigoVisita As Integer, Nombres As String, IdFormato As String, CodigoLocal As Integer, CodigoProyecto As Integer, CodigoUsuario As String) As Integer
         Throw New NotImplementedException("issue 7")
     End Function
 
-    Public Function GetDuplicadoPTID(ByVal Ptid As String, ByVal CodigoProyecto As Integer, ByVal CodigoLocal As Integer) As DataTable
+    Public Function GetDuplicadoPTID(Ptid As String, CodigoProyecto As Integer, CodigoLocal As Integer) As DataTable
         Throw New NotImplementedException("issue 7")
     End Function
 
-    Public Function GetValidacionFControl(ByVal IdFormato As String, ByVal Control As String, ByVal TipoError As Integer) As DataTable
+    Public Function GetValidacionFControl(IdFormato As String, Control As String, TipoError As Integer) As DataTable
         Throw New NotImplementedException("issue 7")
     End Function
 
-    Public Function GetValidacionFRespuestaValor(ByVal IdFormato As String, ByVal Control As String, ByVal TipoError As Integer, ByVal PTID As String, ByVal CodigoProyecto As Integer) As DataTable
+    Public Function GetValidacionFRespuestaValor(IdFormato As String, Control As String, TipoError As Integer, PTID As String, CodigoProyecto As Integer) As DataTable
         Throw New NotImplementedException("issue 7")
     End Function
 
-    Public Function GetValidacionFRespuesta(ByVal IdFormato As String, ByVal Control As String, ByVal TipoError As Integer, ByVal PTID As String, ByVal CodigoProyecto As Integer) As DataTable
+    Public Function GetValidacionFRespuesta(IdFormato As String, Control As String, TipoError As Integer, PTID As String, CodigoProyecto As Integer) As DataTable
         Throw New NotImplementedException("issue 7")
     End Function
 
-    Public Function GetValidacionF(ByVal IdFormato As String, ByVal TipoError As Integer) As DataTable
+    Public Function GetValidacionF(IdFormato As String, TipoError As Integer) As DataTable
         Throw New NotImplementedException("issue 7")
     End Function
 
@@ -103,15 +103,15 @@ Public Class CDRespuesta
         Throw New NotImplementedException("issue 7")
     End Function
 
-    Public Function GetParametrosIdioma(ByVal codigo As Integer, ByVal IdIdioma As String) As DataTable
+    Public Function GetParametrosIdioma(codigo As Integer, IdIdioma As String) As DataTable
         Throw New NotImplementedException("issue 7")
     End Function
 
-    Public Function GetParametros(ByVal codigo As Integer) As DataTable
+    Public Function GetParametros(codigo As Integer) As DataTable
         Throw New NotImplementedException("issue 7")
     End Function
 
-    Public Function ListarDistritos(ByVal CodigoProvincia As String) As DataTable
+    Public Function ListarDistritos(CodigoProvincia As String) As DataTable
         Throw New NotImplementedException("issue 7")
     End Function
 
@@ -123,15 +123,15 @@ Public Class CDRespuesta
         Throw New NotImplementedException("issue 7")
     End Function
 
-    Public Function GetRespuestaValor(ByVal IdCabecera As Integer, ByVal IdFormato As String, ByVal IdSeccion As String, ByVal IdPregunta As String) As DataTable
+    Public Function GetRespuestaValor(IdCabecera As Integer, IdFormato As String, IdSeccion As String, IdPregunta As String) As DataTable
         Throw New NotImplementedException("issue 7")
     End Function
 
-    Public Function GetListarIdsLibres(ByVal CodigoLocal As Integer, ByVal CodigoProyecto As Integer) As DataTable
+    Public Function GetListarIdsLibres(CodigoLocal As Integer, CodigoProyecto As Integer) As DataTable
         Throw New NotImplementedException("issue 7")
     End Function
 
-    Public Function GetRespuesta(ByVal IdCabecera As Integer, ByVal IdFormato As String, ByVal IdSeccion As String, ByVal IdPregunta As String) As DataTable
+    Public Function GetRespuesta(IdCabecera As Integer, IdFormato As String, IdSeccion As String, IdPregunta As String) As DataTable
         Throw New NotImplementedException("issue 7")
     End Function
 

@@ -3,39 +3,39 @@
 ''' </summary>
 Public Class CDUsuario
 
-    Public Function ExisteUsuario2(ByVal CodigoUsuario As String) As DataTable
+    Public Function ExisteUsuario2(CodigoUsuario As String) As DataTable
         Throw New NotImplementedException("issue 3")
     End Function
 
-    Public Function CambiarClave(ByVal CodigoUsuario As String, ByVal ContrasenaAnterior As String, ByVal NuevaContrasena As String) As DataTable
+    Public Function CambiarClave(CodigoUsuario As String, ContrasenaAnterior As String, NuevaContrasena As String) As DataTable
         Throw New NotImplementedException("issue 3")
     End Function
 
-    Public Function ExisteUsuario(ByVal CodigoUsuario As Integer) As DataTable
+    Public Function ExisteUsuario(CodigoUsuario As Integer) As DataTable
         Throw New NotImplementedException("issue 3")
     End Function
 
-    Public Function GetMenuData(ByVal CodigoUsuario As String) As DataTable
+    Public Function GetMenuData(CodigoUsuario As String) As DataTable
         Throw New NotImplementedException("issue 3")
     End Function
 
-    Public Function GetAutogeneradoPTID(ByVal CodigoProyecto As Integer, ByVal CodigoLocal As Integer) As DataTable
+    Public Function GetAutogeneradoPTID(CodigoProyecto As Integer, CodigoLocal As Integer) As DataTable
         Throw New NotImplementedException("issue 3")
     End Function
 
-    Public Function AsignarProyecto(ByVal CodigoUsuario As String, ByVal CodigoProyecto As Integer) As Integer
+    Public Function AsignarProyecto(CodigoUsuario As String, CodigoProyecto As Integer) As Integer
         Throw New NotImplementedException("issue 3")
     End Function
 
-    Public Function QuitarProyectos(ByVal CodigoUsuario As String) As Integer
+    Public Function QuitarProyectos(CodigoUsuario As String) As Integer
         Throw New NotImplementedException("issue 3")
     End Function
 
-    Public Function ListarProyectosAsignados(ByVal CodigoUsuario As String) As DataTable
+    Public Function ListarProyectosAsignados(CodigoUsuario As String) As DataTable
         Throw New NotImplementedException("issue 3")
     End Function
 
-    Public Function ListarServicios(ByVal CodigoLocal As Integer) As DataTable
+    Public Function ListarServicios(CodigoLocal As Integer) As DataTable
         Throw New NotImplementedException("issue 3")
     End Function
 
@@ -43,71 +43,71 @@ Public Class CDUsuario
         Throw New NotImplementedException("issue 3")
     End Function
 
-    Public Function AsignarServicio(ByVal CodigoUsuario As String, ByVal CodigoTipoServicio As Integer) As Integer
+    Public Function AsignarServicio(CodigoUsuario As String, CodigoTipoServicio As Integer) As Integer
         Throw New NotImplementedException("issue 3")
     End Function
 
-    Public Function QuitarServicios(ByVal CodigoUsuario As String) As Integer
+    Public Function QuitarServicios(CodigoUsuario As String) As Integer
         Throw New NotImplementedException("issue 3")
     End Function
 
-    Public Function ListarServiciosAsignados(ByVal CodigoUsuario As String) As DataTable
+    Public Function ListarServiciosAsignados(CodigoUsuario As String) As DataTable
         Throw New NotImplementedException("issue 3")
     End Function
 
-    Public Function AsignarPermiso(ByVal CodigoUsuario As String, ByVal CodigoRol As Integer) As Integer
+    Public Function AsignarPermiso(CodigoUsuario As String, CodigoRol As Integer) As Integer
         Throw New NotImplementedException("issue 3")
     End Function
 
-    Public Function QuitarPermisos(ByVal CodigoUsuario As String) As Integer
+    Public Function QuitarPermisos(CodigoUsuario As String) As Integer
         Throw New NotImplementedException("issue 3")
     End Function
 
-    Public Function ListarPermisosAsignados(ByVal CodigoUsuario As String) As DataTable
+    Public Function ListarPermisosAsignados(CodigoUsuario As String) As DataTable
         Throw New NotImplementedException("issue 3")
     End Function
 
-    Public Function InsertarUsuario(ByVal CodigoLocal As Integer, ByVal LoginUsuario As String, ByVal NombreUsuario As String, ByVal Sobrenombre As String, ByVal Iniciales As String, ByVal Correo As String, ByVal PowerUser As Integer, ByVal Estado As Integer) As Integer
+    Public Function InsertarUsuario(CodigoLocal As Integer, LoginUsuario As String, NombreUsuario As String, Sobrenombre As String, Iniciales As String, Correo As String, PowerUser As Integer, Estado As Integer) As Integer
         Throw New NotImplementedException("issue 3")
     End Function
 
-    Public Function EditarUsuario(ByVal CodigoUsuario As String, ByVal CodigoLocal As Integer, ByVal LoginUsuario As String, ByVal NombreUsuario As String, ByVal Sobrenombre As String, ByVal Iniciales As String, ByVal correo As String, ByVal Estado As Integer) As Integer
+    Public Function EditarUsuario(CodigoUsuario As String, CodigoLocal As Integer, LoginUsuario As String, NombreUsuario As String, Sobrenombre As String, Iniciales As String, correo As String, Estado As Integer) As Integer
         Throw New NotImplementedException("issue 3")
     End Function
 
-    Public Function GetUsuario(ByVal CodigoUsuario As String) As DataTable
+    Public Function GetUsuario(CodigoUsuario As String) As DataTable
         Throw New NotImplementedException("issue 3")
     End Function
 
-    Public Function ResetPassword(ByVal CodigoUsuario As String) As Integer
+    Public Function ResetPassword(CodigoUsuario As String) As Integer
         Throw New NotImplementedException("issue 3")
     End Function
 
-    Public Function ListarUsuariosLocal(ByVal CodigoLocal As Integer) As DataTable
+    Public Function ListarUsuariosLocal(CodigoLocal As Integer) As DataTable
         Throw New NotImplementedException("issue 3")
     End Function
 
-    Public Function ListarProyectosUsuario(ByVal CodigoOrganizacion As Integer, ByVal CodigoUsuario As String) As DataTable
+    Public Function ListarProyectosUsuario(CodigoOrganizacion As Integer, CodigoUsuario As String) As DataTable
         Throw New NotImplementedException("issue 3")
     End Function
 
-    Public Function GrabaPassword(ByVal newPassword As String, ByVal CodigoUsuario As String) As Integer
+    Public Function GrabaPassword(newPassword As String, CodigoUsuario As String) As Integer
         Throw New NotImplementedException("issue 3")
     End Function
 
-    Public Function ValidaPassword(ByVal oldPwd As String, ByVal newPwd As String, ByVal CodigoUsuario As String, ByVal CodigoSede As Integer) As DataTable
+    Public Function ValidaPassword(oldPwd As String, newPwd As String, CodigoUsuario As String, CodigoSede As Integer) As DataTable
         Throw New NotImplementedException("issue 3")
     End Function
 
-    Public Function ValidaUsuario(ByVal user As String, ByVal password As String, ByVal IP As String) As DataTable
+    Public Function ValidaUsuario(user As String, password As String, IP As String) As DataTable
         Throw New NotImplementedException("issue 3")
     End Function
 
-    Public Function SeleccionaUsuario(ByVal codUsuario As String, ByVal IP As String) As DataTable
+    Public Function SeleccionaUsuario(codUsuario As String, IP As String) As DataTable
         Throw New NotImplementedException("issue 3")
     End Function
 
-    Public Function ListarLocalUsuario(ByVal Usuario As String) As DataTable
+    Public Function ListarLocalUsuario(Usuario As String) As DataTable
         Throw New NotImplementedException("issue 3")
     End Function
 

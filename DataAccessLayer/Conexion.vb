@@ -9,7 +9,7 @@ Friend Module Conexion
     ''' </summary>
     Private ReadOnly Cadena As String = If(Environment.GetEnvironmentVariable("CLASSBUSINESS_DB"), "Host=localhost;Username=classbusiness;Password=classbusiness;Database=classbusiness")
 
-    Private Function Comando(ByVal cn As NpgsqlConnection, ByVal sql As String, ByVal valores() As Object) As NpgsqlCommand
+    Private Function Comando(cn As NpgsqlConnection, sql As String, valores() As Object) As NpgsqlCommand
         Dim cmd As New NpgsqlCommand(sql, cn)
         For Each v As Object In valores
             ' Strings go untyped, so the server reads them as the uuid, integer or text they meet.
@@ -26,7 +26,7 @@ Friend Module Conexion
     ''' <summary>
     ''' Runs a query and returns its rows.
     ''' </summary>
-    Friend Function Tabla(ByVal sql As String, ByVal ParamArray valores() As Object) As DataTable
+    Friend Function Tabla(sql As String, ParamArray valores() As Object) As DataTable
         Using cn As New NpgsqlConnection(Cadena)
             Dim dt As New DataTable
             dt.Load(Comando(cn, sql, valores).ExecuteReader())
@@ -35,12 +35,12 @@ Friend Module Conexion
     End Function
 
     ''' <summary>
-    ''' Runs a write: with RETURNING it returns the generated key, else the rows affected.
+    ''' Runs a write: one that returns a row answers its first column (the generated key), any
+    ''' other the number of rows it affected.
     ''' </summary>
-    Friend Function Ejecutar(ByVal sql As String, ByVal ParamArray valores() As Object) As Integer
-        Using cn As New NpgsqlConnection(Cadena)
-            Dim cmd As NpgsqlCommand = Comando(cn, sql, valores)
-            Return If(sql.Contains(" RETURNING "), CInt(cmd.ExecuteScalar()), cmd.ExecuteNonQuery())
+    Friend Function Ejecutar(sql As String, ParamArray valores() As Object) As Integer
+        Using cn As New NpgsqlConnection(Cadena), dr As NpgsqlDataReader = Comando(cn, sql, valores).ExecuteReader()
+            Return If(dr.Read(), CInt(dr(0)), dr.RecordsAffected)
         End Using
     End Function
 

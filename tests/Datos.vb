@@ -18,4 +18,34 @@ Friend Module Datos
         Return Ejecutar("INSERT INTO Organizacion (Descripcion) VALUES ('Org') RETURNING CodigoOrganizacion")
     End Function
 
+    ''' <summary>
+    ''' A new project, through CBProyecto.
+    ''' </summary>
+    Friend Function Proyecto() As Integer
+        Dim p As Integer = Nuevo()
+        Call New CBProyecto().AgregarProyecto(p, "P" & p, "Proyecto " & p, "ES", "1")
+        Return p
+    End Function
+
+    ''' <summary>
+    ''' A new form of the project with one section, through CBFormato: the form's and the section's
+    ''' ids.
+    ''' </summary>
+    Friend Function Formato(proyecto As Integer, Optional tipo As String = "CRF") As String()
+        Dim nemo As String = "F" & Nuevo()
+        Dim cb As New CBFormato
+        cb.InsertarFormato(nemo, "Titulo", "", "", "Fin", tipo, "ES", proyecto, 0, "1", "1")
+        Dim f As String = Sql("SELECT IdFormato FROM Formato WHERE Nemotecnico = $1", nemo).Rows(0)(0).ToString
+        cb.AgregarSeccion(f, "Seccion", "", 1)
+        Return {f, cb.ObtenerSeccionFormato(f).Rows(0)("IdSeccion").ToString}
+    End Function
+
+    ''' <summary>
+    ''' A new question placed last in the form's section, through CBPregunta: its id.
+    ''' </summary>
+    Friend Function Pregunta(f As String(), nemo As String, tipo As String, Optional combo As Integer = 0) As String
+        Call New CBPregunta().AgregarPregunta(f(0), f(1), nemo, "Glosa " & nemo, "", 0, tipo, 1, "", "", "", "1", "", 0, "", "", "", "", combo)
+        Return Sql("SELECT IdPregunta FROM Pregunta WHERE IdFormato = $1 AND Nemotecnico = $2", f(0), nemo).Rows(0)(0).ToString
+    End Function
+
 End Module
