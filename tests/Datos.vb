@@ -48,4 +48,24 @@ Friend Module Datos
         Return Sql("SELECT IdPregunta FROM Pregunta WHERE IdFormato = $1 AND Nemotecnico = $2", f(0), nemo).Rows(0)(0).ToString
     End Function
 
+    ''' <summary>
+    ''' The id of a control as CBRespuesta splits it: a 37-character prefix, the section, the
+    ''' question, a separator, then "IdValor_IdControl".
+    ''' </summary>
+    Friend Function Control(f As String(), pregunta As String, cola As String) As String
+        Return New String("x"c, 37) & f(1) & pregunta & "_" & cola
+    End Function
+
+    ''' <summary>
+    ''' A visit saved through CBRespuesta.RegistroNuevoRespuesta (group 1): v(x) answers question
+    ''' p(x) of the form's section, v2(x) answers the control controles(x). Its IdCabecera.
+    ''' </summary>
+    Friend Function Guardar(f As String(), proyecto As Integer, sede As Integer, ptid As String, fecha As String, p As String(), v As String(), Optional controles As String() = Nothing, Optional v2 As String() = Nothing, Optional visita As Integer = 1) As Integer
+        Dim secciones As New ArrayList
+        For Each x As String In p
+            secciones.Add(f(1))
+        Next
+        Return New CBRespuesta().RegistroNuevoRespuesta(ptid, fecha, 1, visita, "Nombre", f(0), sede, proyecto, "1", New ArrayList(p), New ArrayList(v), New ArrayList(If(controles, New String() {})), New ArrayList(If(v2, New String() {})), secciones, New ArrayList(p), 1)
+    End Function
+
 End Module
