@@ -4,51 +4,51 @@
 Public Class CDLocal
 
     Public Function DeleteParametro(IdCombo As Integer, IdIdioma As String, IdParam As String) As Integer
-        Throw New NotImplementedException("issue 4")
+        Return Ejecutar("DELETE FROM ComboItem WHERE IdCombo = $1 AND IdIdioma = $2 AND IdParam = $3", IdCombo, IdIdioma, IdParam)
     End Function
 
     Public Function EditParametro(IdCombo As Integer, IdIdioma As String, IdParam As String, Descripcion As String, Estado As Integer) As Integer
-        Throw New NotImplementedException("issue 4")
+        Return Ejecutar("UPDATE ComboItem SET Descripcion = $4, Estado = $5 WHERE IdCombo = $1 AND IdIdioma = $2 AND IdParam = $3", IdCombo, IdIdioma, IdParam, Descripcion, Estado)
     End Function
 
     Public Function NewParametro(IdCombo As Integer, IdIdioma As String, IdParam As String, Descripcion As String, Estado As Integer) As Integer
-        Throw New NotImplementedException("issue 4")
+        Return Ejecutar("INSERT INTO ComboItem VALUES ($1, $2, $3, $4, $5)", IdCombo, IdIdioma, IdParam, Descripcion, Estado)
     End Function
 
     Public Function ListaItemsxId(IdCombo As Integer, IdIdioma As String, IdParam As String) As DataTable
-        Throw New NotImplementedException("issue 4")
+        Return Tabla("SELECT * FROM ComboItem WHERE IdCombo = $1 AND IdIdioma = $2 AND IdParam = $3", IdCombo, IdIdioma, IdParam)
     End Function
 
     Public Function ListaItemsxIdCombo(IdCombo As Integer) As DataTable
-        Throw New NotImplementedException("issue 4")
+        Return Tabla("SELECT * FROM ComboItem WHERE IdCombo = $1 ORDER BY IdIdioma, IdParam", IdCombo)
     End Function
 
     Public Function ListaCombosxID(IdCombo As Integer) As DataTable
-        Throw New NotImplementedException("issue 4")
+        Return Tabla("SELECT * FROM Combo WHERE IdCombo = $1", IdCombo)
     End Function
 
     Public Function ListaCombos() As DataTable
-        Throw New NotImplementedException("issue 4")
+        Return Tabla("SELECT * FROM Combo ORDER BY Descripcion")
     End Function
 
     Public Function EditCombo(IdCombo As Integer, Descripcion As String, Estado As Integer) As Integer
-        Throw New NotImplementedException("issue 4")
+        Return Ejecutar("UPDATE Combo SET Descripcion = $2, Estado = $3 WHERE IdCombo = $1", IdCombo, Descripcion, Estado)
     End Function
 
     Public Function NewCombo(Descripcion As String) As Integer
-        Throw New NotImplementedException("issue 4")
+        Return Ejecutar("INSERT INTO Combo (Descripcion) VALUES ($1) RETURNING IdCombo", Descripcion)
     End Function
 
     Public Function AsignarProyecto(CodOrganizacion As Integer, CodigoProyecto As Integer) As Integer
-        Throw New NotImplementedException("issue 4")
+        Return Ejecutar("INSERT INTO OrganizacionProyecto VALUES ($1, $2)", CodOrganizacion, CodigoProyecto)
     End Function
 
     Public Function QuitarProyectos(CodOrganizacion As Integer) As Integer
-        Throw New NotImplementedException("issue 4")
+        Return Ejecutar("DELETE FROM OrganizacionProyecto WHERE CodigoOrganizacion = $1", CodOrganizacion)
     End Function
 
     Public Function ListarProyectosAsignados(CodOrganizacion As Integer) As DataTable
-        Throw New NotImplementedException("issue 4")
+        Return Tabla("SELECT * FROM OrganizacionProyecto WHERE CodigoOrganizacion = $1", CodOrganizacion)
     End Function
 
     Public Function EditarLocal(CodigoLocal As Integer, CodigoOrganizacion As Integer, DescripcionLocal As String, DescripcionCorta As String, Estado As Integer) As Integer

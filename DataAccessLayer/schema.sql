@@ -81,3 +81,7 @@ INSERT INTO Idioma VALUES ('ES', 'Español'), ('EN', 'English');
 INSERT INTO TipoFormato VALUES ('CRF', 'CRF'), ('CASI', 'CASI'), ('DEM', 'Demográfico'), ('TRA', 'Transversal');
 INSERT INTO OpcionRespuesta VALUES ('TEXTO', 'Texto'), ('NUMERO', 'Número'), ('FECHA', 'Fecha'), ('LR', 'Lista de respuestas'), ('OM', 'Opción múltiple'),
   ('LRH', 'Lista de respuestas horizontal'), ('OMH', 'Opción múltiple horizontal'), ('GENERO', 'Género'), ('UBIGEO', 'Ubigeo'), ('CONTACTO', 'Contacto');
+
+-- The answer of a saved record to a question: its chosen values joined by commas, else its text
+CREATE VIEW RespuestaPregunta AS SELECT d.IdCabecera, d.IdFormato, d.IdPregunta, coalesce(string_agg(v.IdValor, ',' ORDER BY v.IdValor), d.ListaValores) AS Respuesta
+  FROM Detalle d LEFT JOIN DetalleValor v USING (IdCabecera, IdPregunta) GROUP BY d.IdCabecera, d.IdFormato, d.IdPregunta, d.ListaValores;
