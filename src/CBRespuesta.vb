@@ -263,9 +263,7 @@ gtR:
                             Call AgregarDetalleValor(IdCabecera, IdFormato, idSeccion, idPregunta, strValidator, 0)
                             GoTo gtid
                         End If
-                        ' The raw htmlValue is stored here, unlike registration, so a partly
-                        ' filled date keeps "dd/" or "mm/".
-                        Call AgregarDetalle(IdCabecera, IdFormato, idSeccion, idPregunta, htmlValue(x).ToString)
+                        Call AgregarDetalle(IdCabecera, IdFormato, idSeccion, idPregunta, strValidator)
 gtid:
                     End If
                 End If
@@ -276,9 +274,7 @@ gtid:
                     strValidator = strValidator.Replace("dd/", "15/")
                     strValidator = strValidator.Replace("mm/", "06/")
                     Dim valor As String = htmlControl2(x).ToString
-                    ' The raw htmlValue2 is stored, so the day and month replacement above does
-                    ' not reach the saved value.
-                    Dim value As String = htmlValue2(x).ToString
+                    Dim value As String = strValidator
                     Dim idSeccion As String = GetIdSeccion(valor).Replace("_", "-")
                     Dim idPregunta As String = GetIdPregunta(valor).Replace("_", "-")
                     Dim idValor As String = GetIdValor(valor)
@@ -287,9 +283,7 @@ gtid:
                     Dim dt As DataTable = cbPreg.ObtenerPregunta(idPregunta)
                     Dim Nemo As String = dt.Rows(0)("IdNemoRespuesta").ToString
 
-                    ' Only UBIGEO gets a value row inserted here. CONTACTO, which registration
-                    ' inserts, only runs the update after the deletes above.
-                    If Nemo = "UBIGEO" Then
+                    If Nemo = "UBIGEO" Or Nemo = "CONTACTO" Then
                         Call AgregarDetalleValor(IdCabecera, IdFormato, idSeccion, idPregunta, idValor, idControl)
                     End If
                     Call EditarDetalleValor(IdCabecera, IdFormato, idSeccion, idPregunta, idValor, idControl, value)
