@@ -113,7 +113,7 @@ Public Class CDFormato
     End Function
 
     Public Function GetNroPreguntaOtroF(idPregunta As String) As Integer
-        Return Ejecutar("SELECT n FROM (SELECT IdPregunta, row_number() OVER (ORDER BY s.Orden, sp.Orden) n FROM SeccionPregunta sp JOIN Seccion s USING (IdFormato, IdSeccion) WHERE IdFormato = (SELECT IdFormato FROM Pregunta WHERE IdPregunta = $1)) x WHERE IdPregunta = $1", idPregunta)
+        Return Ejecutar("SELECT NroPregunta FROM PreguntaNumerada WHERE IdPregunta = $1", idPregunta)
     End Function
 
     Public Function GetPreguntasCalculo(idFormato As String, idSeccion As String, idPregunta As String, idOrden As Integer) As DataTable
@@ -125,7 +125,7 @@ Public Class CDFormato
     End Function
 
     Public Function GetListaDePreguntasF(IdFormato As String) As DataTable
-        Return Tabla("SELECT IdSeccion, p.*, row_number() OVER (ORDER BY s.Orden, sp.Orden) AS NroPregunta FROM SeccionPregunta sp JOIN Seccion s USING (IdFormato, IdSeccion) JOIN Pregunta p USING (IdPregunta) WHERE sp.IdFormato = $1 ORDER BY NroPregunta", IdFormato)
+        Return Tabla("SELECT n.IdSeccion, n.NroPregunta, p.* FROM PreguntaNumerada n JOIN Pregunta p USING (IdPregunta) WHERE n.IdFormato = $1 ORDER BY NroPregunta", IdFormato)
     End Function
 
     Public Function GetFormatoUnico(IdFormato As String) As DataTable

@@ -36,7 +36,7 @@ Public Class CDRespuesta
     End Function
 
     Public Function GetSeccionNroPregunta(IdFormato As String, NroPregunta As Integer) As DataTable
-        Return Tabla("SELECT * FROM (SELECT IdSeccion, IdPregunta, row_number() OVER (ORDER BY s.Orden, sp.Orden) AS NroPregunta FROM SeccionPregunta sp JOIN Seccion s USING (IdFormato, IdSeccion) JOIN Pregunta USING (IdPregunta) WHERE sp.IdFormato = $1) t WHERE NroPregunta = $2", IdFormato, NroPregunta)
+        Return Tabla("SELECT * FROM PreguntaNumerada WHERE IdFormato = $1 AND NroPregunta = $2", IdFormato, NroPregunta)
     End Function
 
     Public Function InsertarValidacionF(IdFormato As String, Control As String, TipoError As Integer, TipoValidacion As Integer, Expresion As String, Mensaje As String) As Integer

@@ -85,3 +85,7 @@ INSERT INTO OpcionRespuesta VALUES ('TEXTO', 'Texto'), ('NUMERO', 'Número'), ('
 -- The answer of a saved record to a question: its chosen values joined by commas, else its text
 CREATE VIEW RespuestaPregunta AS SELECT d.IdCabecera, d.IdFormato, d.IdPregunta, coalesce(string_agg(v.IdValor, ',' ORDER BY v.IdValor), d.ListaValores) AS Respuesta
   FROM Detalle d LEFT JOIN DetalleValor v USING (IdCabecera, IdPregunta) GROUP BY d.IdCabecera, d.IdFormato, d.IdPregunta, d.ListaValores;
+
+-- The placed questions of each form numbered 1, 2, ... in section order, then question order
+CREATE VIEW PreguntaNumerada AS SELECT sp.IdFormato, sp.IdSeccion, sp.IdPregunta, row_number() OVER (PARTITION BY sp.IdFormato ORDER BY s.Orden, sp.Orden) AS NroPregunta
+  FROM SeccionPregunta sp JOIN Seccion s USING (IdFormato, IdSeccion);
