@@ -16,7 +16,7 @@ Public Class CDFormato
     End Function
 
     Public Function GetVariablesTexto(idFormato As String, idSeccion As String) As DataTable
-        Return Tabla("SELECT p.* FROM SeccionPregunta s JOIN Pregunta p USING (IdPregunta) WHERE s.IdFormato = $1 AND IdSeccion = $2 ORDER BY Orden", idFormato, idSeccion)
+        Return New CDPregunta().GetPreguntasPorSeccion(idFormato, idSeccion)
     End Function
 
     Public Function GetSaltoCondicionalIndividual(idFormato As String, idSeccion As String, idPregunta As String) As DataTable

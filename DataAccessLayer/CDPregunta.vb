@@ -8,7 +8,7 @@ Public Class CDPregunta
     End Function
 
     Public Function GetTodasPreguntasxFormato(IdFormato As Guid) As DataTable
-        Return Tabla("SELECT p.*, sp.IdSeccion, sp.Orden FROM SeccionPregunta sp JOIN Seccion s USING (IdSeccion) JOIN Pregunta p USING (IdPregunta) WHERE sp.IdFormato = $1 ORDER BY s.Orden, sp.Orden", IdFormato)
+        Return Tabla("SELECT p.*, n.IdSeccion, n.Orden FROM PreguntaNumerada n JOIN Pregunta p USING (IdPregunta) WHERE n.IdFormato = $1 ORDER BY NroPregunta", IdFormato)
     End Function
 
     Public Function GetTodasPreguntasPorFormato(IdFormato As Guid) As DataTable

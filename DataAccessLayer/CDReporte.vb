@@ -4,7 +4,7 @@
 Public Class CDReporte
 
     ' The form's questions with their answer type, in section order then question order, less one.
-    Private Const Preguntas As String = "SELECT p.IdPregunta, p.Nemotecnico, p.Glosa, p.IdNemoRespuesta FROM Pregunta p JOIN SeccionPregunta sp USING (IdPregunta) JOIN Seccion s USING (IdSeccion) WHERE sp.IdFormato = $1 AND p.IdPregunta <> $2 ORDER BY s.Orden, sp.Orden"
+    Private Const Preguntas As String = "SELECT p.IdPregunta, p.Nemotecnico, p.Glosa, p.IdNemoRespuesta FROM PreguntaNumerada n JOIN Pregunta p USING (IdPregunta) WHERE n.IdFormato = $1 AND p.IdPregunta <> $2 ORDER BY NroPregunta"
 
     Public Function GetListaPreguntas(IdFormato As Guid) As DataTable
         Return Tabla(Preguntas, IdFormato, Guid.Empty)

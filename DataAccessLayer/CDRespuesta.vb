@@ -24,7 +24,8 @@ Public Class CDRespuesta
     End Function
 
     Public Function InsertarValidacionFRespuesta(IdFormato As String, Control As String, TipoError As Integer, ControlExpr As String, IdFormatoRespuesta As String, IdSeccion As String, IdPregunta As String, GrupoVisita As Object, NumeroVisita As Object) As Integer
-        Return Ejecutar("INSERT INTO ValidacionFRespuesta (IdFormato, Control, TipoError, ControlExpr, IdFormatoRespuesta, IdSeccion, IdPregunta, GrupoVisita, NumeroVisita) VALUES ($1, $2, $3, $4, $5, $6, $7, $8, $9)", IdFormato, Control, TipoError, ControlExpr, IdFormatoRespuesta, IdSeccion, IdPregunta, GrupoVisita, NumeroVisita)
+        ' A plain answer reference: no Valor, no IdControl.
+        Return InsertarValidacionFRespuestaValor(IdFormato, Control, TipoError, ControlExpr, IdFormatoRespuesta, IdSeccion, IdPregunta, Nothing, Nothing, GrupoVisita, NumeroVisita)
     End Function
 
     Public Function InsertarValidacionFRespuestaValor(IdFormato As String, Control As String, TipoError As Integer, ControlExpr As String, IdFormatoRespuesta As String, IdSeccion As String, IdPregunta As String, Valor As String, IdControl As Object, GrupoVisita As Object, NumeroVisita As Object) As Integer

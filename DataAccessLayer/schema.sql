@@ -87,5 +87,5 @@ CREATE VIEW RespuestaPregunta AS SELECT d.IdCabecera, d.IdFormato, d.IdPregunta,
   FROM Detalle d LEFT JOIN DetalleValor v USING (IdCabecera, IdPregunta) GROUP BY d.IdCabecera, d.IdFormato, d.IdPregunta, d.ListaValores;
 
 -- The placed questions of each form numbered 1, 2, ... in section order, then question order
-CREATE VIEW PreguntaNumerada AS SELECT sp.IdFormato, sp.IdSeccion, sp.IdPregunta, row_number() OVER (PARTITION BY sp.IdFormato ORDER BY s.Orden, sp.Orden) AS NroPregunta
+CREATE VIEW PreguntaNumerada AS SELECT sp.IdFormato, sp.IdSeccion, sp.IdPregunta, sp.Orden, row_number() OVER (PARTITION BY sp.IdFormato ORDER BY s.Orden, sp.Orden) AS NroPregunta
   FROM SeccionPregunta sp JOIN Seccion s USING (IdFormato, IdSeccion);
