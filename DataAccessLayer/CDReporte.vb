@@ -15,8 +15,9 @@ Public Class CDReporte
     End Function
 
     Public Function GetOpcionesPregunta(IdFormato As Guid, IdPregunta As Guid, Tipo As String) As DataTable
-        ' A list answer keeps its options in its labels, any other in its option list.
-        Return Tabla("SELECT c.IdValor::text AS Valor, c.Descripcion FROM Etiqueta e JOIN EtiquetaControl c USING (IdEtiqueta) WHERE e.IdPregunta = $2 AND $3::text IN ('LR', 'OM', 'LRH', 'OMH') " &
+        ' A list answer keeps its options in its labels, one per value with the text of its first
+        ' control, any other in its option list.
+        Return Tabla("SELECT c.IdValor::text AS Valor, (array_agg(c.Descripcion ORDER BY c.Orden, c.IdControl))[1] AS Descripcion FROM Etiqueta e JOIN EtiquetaControl c USING (IdEtiqueta) WHERE e.IdPregunta = $2 AND $3::text IN ('LR', 'OM', 'LRH', 'OMH') GROUP BY c.IdValor " &
             "UNION ALL SELECT i.IdParam, i.Descripcion FROM Pregunta p JOIN Formato f USING (IdFormato) JOIN ComboItem i ON i.IdCombo = p.IdCombo AND i.IdIdioma = f.IdIdioma " &
             "WHERE p.IdFormato = $1 AND p.IdPregunta = $2 AND $3::text NOT IN ('LR', 'OM', 'LRH', 'OMH') ORDER BY 1", IdFormato, IdPregunta, Tipo)
     End Function

@@ -82,8 +82,8 @@ INSERT INTO TipoFormato VALUES ('CRF', 'CRF'), ('CASI', 'CASI'), ('DEM', 'Demogr
 INSERT INTO OpcionRespuesta VALUES ('TEXTO', 'Texto'), ('NUMERO', 'Número'), ('FECHA', 'Fecha'), ('LR', 'Lista de respuestas'), ('OM', 'Opción múltiple'),
   ('LRH', 'Lista de respuestas horizontal'), ('OMH', 'Opción múltiple horizontal'), ('GENERO', 'Género'), ('UBIGEO', 'Ubigeo'), ('CONTACTO', 'Contacto');
 
--- The answer of a saved record to a question: its chosen values joined by commas, else its text
-CREATE VIEW RespuestaPregunta AS SELECT d.IdCabecera, d.IdFormato, d.IdPregunta, coalesce(string_agg(v.IdValor, ',' ORDER BY v.IdValor), d.ListaValores) AS Respuesta
+-- The answer of a saved record to a question: its chosen values, each once, joined by commas, else its text
+CREATE VIEW RespuestaPregunta AS SELECT d.IdCabecera, d.IdFormato, d.IdPregunta, coalesce(string_agg(DISTINCT v.IdValor, ',' ORDER BY v.IdValor), d.ListaValores) AS Respuesta
   FROM Detalle d LEFT JOIN DetalleValor v USING (IdCabecera, IdPregunta) GROUP BY d.IdCabecera, d.IdFormato, d.IdPregunta, d.ListaValores;
 
 -- The placed questions of each form numbered 1, 2, ... in section order, then question order

@@ -57,18 +57,18 @@ Public Class RespuestaTests
         Dim p As Integer = Proyecto(), f As String() = Formato(p)
         Dim t As String = Pregunta(f, "T", "TEXTO"), k As String = Pregunta(f, "K", "CONTACTO")
         Dim v As String = "V" & p, ctl As String = Control(f, t, "0_0"), dt As New DataTable
-        Guardar(f, p, 1, v, "01/01/2021", {t}, {"9"}, {Control(f, k, "1_0")}, {"7"})
+        Guardar(f, p, 1, v, "01/01/2021", {t}, {"9"}, {Control(f, k, "1_0"), Control(f, k, "2_0")}, {"7", "8"})
         For Each n As String In "ControlExpr Tipo Valor IdFormato IdSeccion IdPregunta IdControl GrupoVisita NumeroVisita".Split(" "c)
             dt.Columns.Add(n)
         Next
         dt.Rows.Add("A", "CRF", "", f(0), f(1), t)
-        dt.Rows.Add("B", "CRF", "1", f(0), f(1), k, "0")
+        dt.Rows.Add("B", "CRF", "2", f(0), f(1), k, "0")
         cb.RegistroValidacion(f(0), ctl, 1, 1, "A>B", "m", dt)
         Assert.Equal("A>B", cb.ObtenerValidacionF(f(0), 1).Rows(0)("Expresion").ToString)
         Assert.Equal(2, cb.ObtenerValidacionFControl(f(0), ctl, 1).Rows.Count)
         Assert.Equal("9", cb.ObtenerValidacionFRespuesta(f(0), ctl, 1, v, p).Rows(0)("Respuesta").ToString)
-        Assert.Equal("7", cb.ObtenerValidacionFRespuestaValor(f(0), ctl, 1, v, p).Rows(0)("Respuesta").ToString)
-        Assert.Equal("1", cb.ObtenerValidacionRespuestaEdit(f(0), ctl, 1, "B").Rows(0)("Valor").ToString)
+        Assert.Equal("8", Assert.Single(cb.ObtenerValidacionFRespuestaValor(f(0), ctl, 1, v, p).Rows)("Respuesta").ToString)
+        Assert.Equal("2", cb.ObtenerValidacionRespuestaEdit(f(0), ctl, 1, "B").Rows(0)("Valor").ToString)
         Assert.Equal(t, cb.ObtenerRespuestaValidacionF(f(0), f(1)).Rows(0)("IdPregunta").ToString)
         Assert.Equal(k, cb.ObtenerSeccionNroPregunta(f(0), 2).Rows(0)("IdPregunta").ToString)
 
