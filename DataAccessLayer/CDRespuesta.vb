@@ -89,8 +89,8 @@ Public Class CDRespuesta
         Return Tabla("SELECT * FROM ValidacionFControl WHERE IdFormato = $1 AND Control = $2 AND TipoError = $3", IdFormato, Control, TipoError)
     End Function
 
-    ' A valued reference reads the saved value of its value id and control; an empty Valor, the control's.
     Public Function GetValidacionFRespuestaValor(IdFormato As String, Control As String, TipoError As Integer, PTID As String, CodigoProyecto As Integer) As DataTable
+        ' A valued reference reads the saved value of its value id and control; an empty Valor, the control's.
         Return Tabla("SELECT r.*, d.Valor AS Respuesta FROM ValidacionFRespuesta r LEFT JOIN (DetalleValor d JOIN Cabecera c ON c.IdCabecera = d.IdCabecera AND c.PTID = $4 AND c.CodigoProyecto = $5) ON d.IdFormato = r.IdFormatoRespuesta AND d.IdSeccion = r.IdSeccion AND d.IdPregunta = r.IdPregunta AND c.CodigoGrupoVisita = coalesce(r.GrupoVisita, c.CodigoGrupoVisita) AND c.CodigoVisita = coalesce(r.NumeroVisita, c.CodigoVisita) AND d.IdControl = r.IdControl AND (r.Valor = '' OR d.IdValor = r.Valor) WHERE r.IdFormato = $1 AND r.Control = $2 AND r.TipoError = $3 AND r.Valor IS NOT NULL", IdFormato, Control, TipoError, PTID, CodigoProyecto)
     End Function
 
