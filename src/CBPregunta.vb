@@ -23,8 +23,8 @@ Public Class CBPregunta
     Public Function GetIdPregunta(ByVal id As String) As String
         Dim respuesta As String = ""
         ' Takes 36 characters starting at offset 73, which is 37 + 36, right after the piece
-        ' GetIdSeccion reads. The same 108-character check applies.
-        If (id.Length >= 108) Then respuesta = id.Substring(73, 36)
+        ' GetIdSeccion reads. Ids shorter than 109 characters give an empty string.
+        If (id.Length >= 109) Then respuesta = id.Substring(73, 36)
         Return respuesta
     End Function
 

@@ -347,7 +347,7 @@ gtid:
     ''' <summary>
     ''' Ids in htmlControl2 hold a 37-character prefix, then the section GUID at 37–72, the question
     ''' GUID at 73–108, one separator and "IdValor_IdControl" from index 110 on. Ids shorter than
-    ''' 108 characters yield an empty string here.
+    ''' 108 characters (109 for the question) yield an empty string here.
     ''' </summary>
     Public Function GetIdSeccion(ByVal id As String) As String
         Dim codigo As String = ""
@@ -358,19 +358,19 @@ gtid:
     End Function
     Public Function GetIdPregunta(ByVal id As String) As String
         Dim codigo As String = ""
-        If id.Length >= 108 Then
+        If id.Length >= 109 Then
             codigo = id.Substring(73, 36)
         End If
         Return codigo
     End Function
     ''' <summary>
     ''' Returns the first "_"-separated part after index 110, for example "3" from the tail "3_12".
-    ''' Ids shorter than 109 characters return "".
+    ''' Ids shorter than 110 characters return "".
     ''' </summary>
     Public Function GetIdValor(ByVal id As String) As String
         Dim codigo As String = ""
         Dim valor As String = ""
-        If id.Length >= 109 Then
+        If id.Length >= 110 Then
             codigo = id.Substring(110)
             valor = StringParse(codigo, "_", 1)
         End If
@@ -378,13 +378,13 @@ gtid:
     End Function
     ''' <summary>
     ''' The second part after index 110 is converted to Integer implicitly, so a missing or
-    ''' non-numeric part throws. For example, the tail "3_12" gives 12. Ids shorter than 109
+    ''' non-numeric part throws. For example, the tail "3_12" gives 12. Ids shorter than 110
     ''' characters return 0.
     ''' </summary>
     Public Function GetIdControl(ByVal id As String) As Integer
         Dim codigo As String = ""
         Dim valor As Integer
-        If id.Length >= 109 Then
+        If id.Length >= 110 Then
             codigo = id.Substring(110)
             valor = StringParse(codigo, "_", 2)
         End If
