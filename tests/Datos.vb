@@ -1,3 +1,6 @@
+' The saves run in serializable transactions, so tests that run at once could fail each other.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' What the tests share: fresh codes, and SQL for the reference rows that no CB class writes.
 ''' </summary>
