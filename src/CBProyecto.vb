@@ -117,15 +117,15 @@ Public Class CBProyecto
                                        ByVal strFechaGeoInicio As String, ByVal strFechaGeoFin As String, ByVal distrito As String) As DataTable
         ' Unlike the other methods, each geographic listing creates its own CDProyecto per call
         ' instead of using the class field.
-        Dim objCDFormato As New CDProyecto
-        Return objCDFormato.ListarGeo_PTIDMAPA(PTID, CodigoProyecto, strFechaGeoInicio, strFechaGeoFin, distrito)
+        Dim objCDProyecto As New CDProyecto
+        Return objCDProyecto.ListarGeo_PTIDMAPA(PTID, CodigoProyecto, strFechaGeoInicio, strFechaGeoFin, distrito)
     End Function
     Public Function ListarGeo_FECHA(ByVal CodigoProyecto As Integer) As DataTable
-        Dim objCDFormato As New CDProyecto
-        Return objCDFormato.ListarGeo_fecha(CodigoProyecto)
+        Dim objCDProyecto As New CDProyecto
+        Return objCDProyecto.ListarGeo_fecha(CodigoProyecto)
     End Function
     Public Function ListarDistrito(ByVal CodigoProyecto As Integer) As DataTable
-        Dim objCDFormato As New CDProyecto
-        Return objCDFormato.ListarDistrito(CodigoProyecto)
+        Dim objCDProyecto As New CDProyecto
+        Return objCDProyecto.ListarDistrito(CodigoProyecto)
     End Function
 End Class
