@@ -58,12 +58,8 @@ Public Class CBPregunta
      ByVal Longitud As String, ByVal Decimales As String, ByVal RutaImagen As String, ByVal Usuario As String,
      ByVal Condicional As String, ByVal Personalizado As Integer, ByVal Minimo As String, ByVal Maximo As String, ByVal Steps As String, ByVal Escala As String, ByVal IdCombo As Integer) As Integer
         ' Returns whatever integer the data layer reports for the insert, unchanged.
-        Dim ID As Integer = objCDPregunta.InsertarPregunta(IdFormato, IdSeccion, Nemotecnico,
+        Return objCDPregunta.InsertarPregunta(IdFormato, IdSeccion, Nemotecnico,
           Glosa, Instrucciones, Obligatorio, OpcRpta, NumCol, Longitud, Decimales, RutaImagen, Usuario, Condicional, Personalizado, Minimo, Maximo, Steps, Escala, IdCombo)
-
-
-
-        Return ID
 
     End Function
 
