@@ -185,12 +185,11 @@ gtid:
                 If Not (String.IsNullOrEmpty(strValidator.Trim) Or strValidator = "dd/mm/aaaa") Then
                     strValidator = strValidator.Replace("dd/", "15/")
                     strValidator = strValidator.Replace("mm/", "06/")
-                    Dim valor As String = htmlControl2(x).ToString
-                    Dim value As String = strValidator
-                    Dim idSeccion As String = GetIdSeccion(valor).Replace("_", "-")
-                    Dim idPregunta As String = GetIdPregunta(valor).Replace("_", "-")
-                    Dim idValor As String = GetIdValor(valor)
-                    Dim idControl As Integer = GetIdControl(valor)
+                    Dim control As String = htmlControl2(x).ToString
+                    Dim idSeccion As String = GetIdSeccion(control).Replace("_", "-")
+                    Dim idPregunta As String = GetIdPregunta(control).Replace("_", "-")
+                    Dim idValor As String = GetIdValor(control)
+                    Dim idControl As Integer = GetIdControl(control)
 
                     Dim dt As DataTable = cbPreg.ObtenerPregunta(idPregunta)
                     Dim Nemo As String = dt.Rows(0)("IdNemoRespuesta").ToString
@@ -201,7 +200,7 @@ gtid:
                     If Nemo = "UBIGEO" Or Nemo = "CONTACTO" Then
                         Call AgregarDetalleValor(IdCabecera, IdFormato, idSeccion, idPregunta, idValor, idControl)
                     End If
-                    Call EditarDetalleValor(IdCabecera, IdFormato, idSeccion, idPregunta, idValor, idControl, value)
+                    Call EditarDetalleValor(IdCabecera, IdFormato, idSeccion, idPregunta, idValor, idControl, strValidator)
                 End If
             Next
             scope.Complete()
@@ -273,12 +272,11 @@ gtid:
                 If Not (String.IsNullOrEmpty(strValidator.Trim) Or strValidator = "dd/mm/aaaa") Then
                     strValidator = strValidator.Replace("dd/", "15/")
                     strValidator = strValidator.Replace("mm/", "06/")
-                    Dim valor As String = htmlControl2(x).ToString
-                    Dim value As String = strValidator
-                    Dim idSeccion As String = GetIdSeccion(valor).Replace("_", "-")
-                    Dim idPregunta As String = GetIdPregunta(valor).Replace("_", "-")
-                    Dim idValor As String = GetIdValor(valor)
-                    Dim idControl As Integer = GetIdControl(valor)
+                    Dim control As String = htmlControl2(x).ToString
+                    Dim idSeccion As String = GetIdSeccion(control).Replace("_", "-")
+                    Dim idPregunta As String = GetIdPregunta(control).Replace("_", "-")
+                    Dim idValor As String = GetIdValor(control)
+                    Dim idControl As Integer = GetIdControl(control)
 
                     Dim dt As DataTable = cbPreg.ObtenerPregunta(idPregunta)
                     Dim Nemo As String = dt.Rows(0)("IdNemoRespuesta").ToString
@@ -286,7 +284,7 @@ gtid:
                     If Nemo = "UBIGEO" Or Nemo = "CONTACTO" Then
                         Call AgregarDetalleValor(IdCabecera, IdFormato, idSeccion, idPregunta, idValor, idControl)
                     End If
-                    Call EditarDetalleValor(IdCabecera, IdFormato, idSeccion, idPregunta, idValor, idControl, value)
+                    Call EditarDetalleValor(IdCabecera, IdFormato, idSeccion, idPregunta, idValor, idControl, strValidator)
                 End If
             Next
             scope.Complete()
