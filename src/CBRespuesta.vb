@@ -27,7 +27,7 @@ Public Class CBRespuesta
                         If dr("Valor").ToString.Equals("") And TipoValidacion <> 2 Then
                             objCDRespuesta.InsertarValidacionFRespuesta(IdFormato, Control, TipoError, dr("ControlExpr").ToString, dr("IdFormato").ToString, dr("IdSeccion").ToString, dr("IdPregunta").ToString, dr("GrupoVisita"), dr("NumeroVisita"))
                         Else
-                            objCDRespuesta.InsertarValidacionFRespuestaValor(IdFormato, Control, TipoError, dr("ControlExpr").ToString, dr("IdFormato").ToString, dr("IdSeccion").ToString, dr("IdPregunta").ToString, CType(dr("Valor"), String), dr("IdControl"), dr("GrupoVisita"), dr("NumeroVisita"))
+                            objCDRespuesta.InsertarValidacionFRespuestaValor(IdFormato, Control, TipoError, dr("ControlExpr").ToString, dr("IdFormato").ToString, dr("IdSeccion").ToString, dr("IdPregunta").ToString, dr("Valor"), dr("IdControl"), dr("GrupoVisita"), dr("NumeroVisita"))
                         End If
                     End If
                 End If
@@ -58,7 +58,7 @@ Public Class CBRespuesta
                             ' ActualizaValidacion passes them as read from the row.
                             objCDRespuesta.InsertarValidacionFRespuesta(IdFormato, Control, TipoError, dr("ControlExpr").ToString, dr("IdFormato").ToString, dr("IdSeccion").ToString, dr("IdPregunta").ToString, IIf(dr.IsNull("GrupoVisita"), Nothing, dr("GrupoVisita")), IIf(dr.IsNull("NumeroVisita"), Nothing, dr("NumeroVisita")))
                         Else
-                            objCDRespuesta.InsertarValidacionFRespuestaValor(IdFormato, Control, TipoError, dr("ControlExpr").ToString, dr("IdFormato").ToString, dr("IdSeccion").ToString, dr("IdPregunta").ToString, CType(dr("Valor"), String), dr("IdControl"), IIf(dr.IsNull("GrupoVisita"), Nothing, dr("GrupoVisita")), IIf(dr.IsNull("NumeroVisita"), Nothing, dr("NumeroVisita")))
+                            objCDRespuesta.InsertarValidacionFRespuestaValor(IdFormato, Control, TipoError, dr("ControlExpr").ToString, dr("IdFormato").ToString, dr("IdSeccion").ToString, dr("IdPregunta").ToString, dr("Valor"), dr("IdControl"), IIf(dr.IsNull("GrupoVisita"), Nothing, dr("GrupoVisita")), IIf(dr.IsNull("NumeroVisita"), Nothing, dr("NumeroVisita")))
                         End If
                     End If
                 End If
