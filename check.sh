@@ -8,8 +8,12 @@ DB=${DB:-classbusiness}
 if ! command -v pg_lsclusters >/dev/null || [ -z "$(pg_lsclusters -h)" ]; then
   apt-get update && apt-get install -y postgresql
 fi
-read -r VER CLUSTER _ < <(pg_lsclusters -h | head -1)
-pg_ctlcluster "$VER" "$CLUSTER" start 2>/dev/null || true
+read -r VER CLUSTER PORT STATUS _ < <(pg_lsclusters -h | head -1)
+if [[ $STATUS == down* ]]; then
+  # a socket lock left by a server that was not shut down names a pid that may now be another process
+  rm -f "/var/run/postgresql/.s.PGSQL.$PORT.lock"
+  pg_ctlcluster "$VER" "$CLUSTER" start
+fi
 as_postgres() { su postgres -c "$*"; }
 as_postgres "psql -qc \"DO \\\$\\\$ BEGIN CREATE ROLE classbusiness LOGIN PASSWORD 'classbusiness'; EXCEPTION WHEN duplicate_object THEN END \\\$\\\$\""
 as_postgres "dropdb --if-exists $DB && createdb -O classbusiness $DB"
